@@ -138,7 +138,7 @@ Public Class Removals
         ' Only the sdFolder subkey is deleted, and other subkeys under the product key are kept.
         ' DeleteSubKey with False does not throw when the key is missing.
         For Each Registries In RegistryCurrent.GetSubKeyNames
-            If Registries = "sdFolder" Then
+            If String.Equals(Registries, "sdFolder", StringComparison.OrdinalIgnoreCase) Then
                 Dim RegistryCurrent3 As RegistryKey = RegistryCurrent.OpenSubKey(Registries)
                 RegistryCurrent.DeleteSubKey(Registries, False)
             End If
