@@ -38,6 +38,27 @@ Public Class RemovalsTests
     End Sub
 
     <Fact>
+    Public Sub OkKeepsSharedFolderHoldingOverTwoGigabytes()
+        ' Drive letters are not mapped here, so C:\... is read under the current folder.
+        Dim WorkDir As String = Path.Combine(Path.GetTempPath(), "uninstall-" & Guid.NewGuid().ToString("N"))
+        Dim SharedFolder As String = Path.Combine(WorkDir, "C:", "Program Files", "Common Files", "Garlarix")
+        Directory.CreateDirectory(SharedFolder)
+        Dim OldDir As String = Environment.CurrentDirectory
+        Try
+            ' Another program's 3 GB file, sparse so that it takes no disk space.
+            Using Other As New FileStream(Path.Combine(SharedFolder, "other.dat"), FileMode.Create)
+                Other.SetLength(3L * 1024 * 1024 * 1024)
+            End Using
+            Environment.CurrentDirectory = WorkDir
+            ClickOk()
+            Assert.True(File.Exists(Path.Combine(SharedFolder, "other.dat")))
+        Finally
+            Environment.CurrentDirectory = OldDir
+            Directory.Delete(WorkDir, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GetFolderSizeSumsSubfoldersAndIsZeroForMissingPath()
         Dim Root As String = Path.Combine(Path.GetTempPath(), "size-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(Root, "sub"))

@@ -163,7 +163,7 @@ Public Class Removals
         MyFile = "C:\Program Files\Common Files\Garlarix\"
         ' The shared folder is deleted only when its files total under 20 bytes, so content
         ' belonging to other programs is kept.
-        Dim TheSize As Integer = GetFolderSize(MyFile, True)
+        Dim TheSize As Long = GetFolderSize(MyFile, True)
         If TheSize < 20 Then
             On Error Resume Next
             Directory.Delete("C:\Program Files\Common Files\Garlarix", True)
