@@ -170,7 +170,7 @@ Public Class FolderShredder
             Loop
 
             For intaWritePass = 0 To intOverwriteNum
-                Dim objStream As New FileStream(strFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                Using objStream As New FileStream(strFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
 
                 objStream.Seek(0, SeekOrigin.Begin)
                 intWait = 1
@@ -184,6 +184,7 @@ Public Class FolderShredder
 
                 objStream.Flush()
                 objStream.Close()
+                End Using
                 Application.DoEvents()
             Next
 

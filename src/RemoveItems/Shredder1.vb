@@ -135,7 +135,7 @@ Public Class Shredder1
             For intaWritePass = 0 To intOverwriteNum
                 ' With FileShare.None, opening fails while another process holds the file, and
                 ' that ends every remaining pass for this file.
-                Dim objStream As New FileStream(strFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                Using objStream As New FileStream(strFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
 
                 objStream.Seek(0, SeekOrigin.Begin)
                 Thread.Sleep(10)
@@ -147,6 +147,7 @@ Public Class Shredder1
 
                 objStream.Flush()
                 objStream.Close()
+                End Using
                 ' Lets the form repaint between passes, since this runs on the UI thread.
                 Application.DoEvents()
             Next
