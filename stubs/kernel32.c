@@ -1,11 +1,12 @@
-/* Stand-in for the one kernel32 entry that Shredder1 declares, DeleteFileA, built as
-   libkernel32.so for Mono to load in place of the Windows DLL. Deletes the named file, reading
-   "\" as "/"; returns nonzero on success and 0 on failure, as the Windows call does. */
+/* Stand-in for the one kernel32 entry that Shredder1 declares, DeleteFileW, built as
+   libkernel32.so for Mono to load in place of the Windows DLL. Mono hands a Declare's string
+   over as UTF-8 whatever its character set, so the path arrives here as UTF-8. Deletes the named
+   file, reading "\" as "/"; returns nonzero on success and 0 on failure, as the Windows call does. */
 #include <stdlib.h>
 #include <string.h>
 #include <unistd.h>
 
-int DeleteFileA(const char *name)
+int DeleteFileW(const char *name)
 {
     char *path = strdup(name);
     int ok;

@@ -16,10 +16,10 @@ Public Class Shredder1
 #Region "Shredder Code"
 
     ''' <summary>
-    ''' The ANSI entry point, so the path is passed as an ANSI string. It removes a file under the
-    ''' numeric name it was just given.
+    ''' The Unicode entry point, so a path with characters outside the ANSI code page reaches it
+    ''' unchanged. It removes a file under the numeric name it was just given.
     ''' </summary>
-    Private Declare Function DeleteFile& Lib "kernel32" Alias "DeleteFileA" (ByVal lpFileName$)
+    Private Declare Unicode Function DeleteFile& Lib "kernel32" Alias "DeleteFileW" (ByVal lpFileName$)
 
     ''' <summary>
     ''' These fields are shared by recursive calls. For Each takes the array when the loop starts,
