@@ -25,7 +25,7 @@ Public Class Removals
     ''' <summary>
     ''' A single FolderShredder instance whose fields carry state between its calls.
     ''' </summary>
-    Private write As New FolderShredder
+    Private shredder As New FolderShredder
 
 #End Region
 #Region "Processes"
@@ -61,10 +61,10 @@ Public Class Removals
         ' Both the older and the newer profile layouts are checked. Passing 1 means two overwrite
         ' passes per file.
         If Directory.Exists("C:\Documents and Settings\" & Environment.UserName & "\My Documents\Secure Deletion") Then
-            write.ShredFolder("C:\Documents and Settings\" & Environment.UserName & "\My Documents\Secure Deletion", 1)
+            shredder.ShredFolder("C:\Documents and Settings\" & Environment.UserName & "\My Documents\Secure Deletion", 1)
         End If
         If Directory.Exists("C:\Users\" & Environment.UserName & "\Documents\Secure Deletion") Then
-            write.ShredFolder("C:\Users\" & Environment.UserName & "\Documents\Secure Deletion", 1)
+            shredder.ShredFolder("C:\Users\" & Environment.UserName & "\Documents\Secure Deletion", 1)
         End If
         On Error Resume Next
         FolderProgress.Value = 30
