@@ -133,14 +133,13 @@ Public Class Removals
         On Error Resume Next
         Dim RegistryCurrent As RegistryKey
         RegistryCurrent = Registry.CurrentUser
-        Dim Registries As String
+        Dim SubKeyName As String
         RegistryCurrent = RegistryCurrent.OpenSubKey("Software\Garlarix", True)
         ' Only the sdFolder subkey is deleted, and other subkeys under the product key are kept.
         ' DeleteSubKey with False does not throw when the key is missing.
-        For Each Registries In RegistryCurrent.GetSubKeyNames
-            If String.Equals(Registries, "sdFolder", StringComparison.OrdinalIgnoreCase) Then
-                Dim RegistryCurrent3 As RegistryKey = RegistryCurrent.OpenSubKey(Registries)
-                RegistryCurrent.DeleteSubKey(Registries, False)
+        For Each SubKeyName In RegistryCurrent.GetSubKeyNames
+            If String.Equals(SubKeyName, "sdFolder", StringComparison.OrdinalIgnoreCase) Then
+                RegistryCurrent.DeleteSubKey(SubKeyName, False)
             End If
         Next
         i = 1
@@ -148,8 +147,8 @@ Public Class Removals
             i = i + 1
         Loop
         ' The parent key is removed only when no other subkeys remain under it.
-        Dim regName As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Garlarix", False)
-        Dim subCount As Integer = regName.SubKeyCount
+        Dim GarlarixKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Garlarix", False)
+        Dim subCount As Integer = GarlarixKey.SubKeyCount
         If subCount = 0 Then
             On Error Resume Next
             Registry.CurrentUser.DeleteSubKey("Software\Garlarix", False)
@@ -159,12 +158,9 @@ Public Class Removals
             On Error Resume Next
             Directory.Delete("C:\Program Files\Common Files\Garlarix\sdFolder", True)
         End If
-        Dim MyFile As String
-        MyFile = "C:\Program Files\Common Files\Garlarix\"
         ' The shared folder is deleted only when its files total under 20 bytes, so content
         ' belonging to other programs is kept.
-        Dim TheSize As Long = GetFolderSize(MyFile, True)
-        If TheSize < 20 Then
+        If GetFolderSize("C:\Program Files\Common Files\Garlarix\", True) < 20 Then
             On Error Resume Next
             Directory.Delete("C:\Program Files\Common Files\Garlarix", True)
         End If
