@@ -160,9 +160,8 @@ Public Class FolderShredder
             intFileSize = FileLen(strFile)
 
             For intaPass = 0 To intOverwriteNum
-                ' CStr makes the conversion explicit and gives the same values as in Shredder1:
-                ' "1" gives 49, "2" gives 50.
-                intaFillChars(intaPass) = Asc(CStr(1 + intaPass))
+                ' As in Shredder1, pass 0 fills with "1" (49) and pass 1 with "2" (50).
+                intaFillChars(intaPass) = Asc(1 + intaPass)
             Next
             intWait = 1
             Do While intWait <> 100
